@@ -1,0 +1,17 @@
+'=================================================================
+' Stand-in for the rich text editor control that the page's question dialog uses. No package of
+' the editor is served, so this is a plain multi-line text box with the members the page calls.
+' Its text is taken as typed, HTML included (web.config turns request validation off).
+'-----------------------------------------------------------------
+Namespace CKEditor.NET
+    Public Class CKEditorControl
+        Inherits System.Web.UI.WebControls.TextBox
+
+        Public Sub New()
+            TextMode = System.Web.UI.WebControls.TextBoxMode.MultiLine
+        End Sub
+
+        ' Folder of the editor's scripts; the stand-in has none to load.
+        Public Property BasePath As String
+    End Class
+End Namespace
