@@ -245,7 +245,6 @@ Public Class CheckListForm
     Protected Sub btnAddItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddItem.Click
         Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
         Dim dtoDyn As New Cylaza.Mediware.CAS.Core.DynDto()
-        txtItemDesc.Text = "."
         If txtItemDesc.Text.Trim = "" Then
             RunScript("ShowError('Warning','Please enter description');")
             txtItemDesc.Focus()
@@ -266,7 +265,7 @@ Public Class CheckListForm
         dtoDyn.FormDetDesc = txtItemDesc.Text.Trim()
         dtoDyn.FormDetOrder = Val(txtOrder.Value.Trim())
         dtoDyn.FormDetStatus = CStr(IIf(chkActive.Checked = True, "Y", "N"))
-        dtoDyn.FormControlType = "K"
+        dtoDyn.FormControlType = ddlControlType.SelectedValue
         dtoDyn.FormDetMultipleData = txtMultipleData.Value.Trim()
         If dtoDyn.FormControlType = "K" Then
             dtoDyn.FormDetMultipleData = txtCustomData.Text
