@@ -13,5 +13,13 @@ Namespace CKEditor.NET
 
         ' Folder of the editor's scripts; the stand-in has none to load.
         Public Property BasePath As String
+
+        ' A multi-line text box writes a line break after its opening tag; written without the
+        ' indent that follows it, the text posts back as it was.
+        Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
+            RenderBeginTag(writer)
+            writer.Write(vbLf & System.Web.HttpUtility.HtmlEncode(Text))
+            RenderEndTag(writer)
+        End Sub
     End Class
 End Namespace
