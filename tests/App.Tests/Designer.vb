@@ -31,9 +31,9 @@ Public Class Designer
         For Each tag As Match In Regex.Matches(Html, "<select\b([^>]*)>(.*?)</select>", RegexOptions.Singleline)
             Dim options As MatchCollection = Regex.Matches(tag.Groups(2).Value, "<option\b[^>]*>")
             Dim chosen As Match = options.FirstOrDefault(Function(o) o.Value.Contains("selected"), options.FirstOrDefault())
-            If chosen IsNot Nothing Then result(Attributes(tag.Value)("name")) = Attributes(chosen.Value)("value")
+            If chosen IsNot Nothing AndAlso tag.Groups(1).Value.Contains("name=") Then result(Attributes(tag.Value)("name")) = Attributes(chosen.Value)("value")
         Next
-        For Each tag As Match In Regex.Matches(Html, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.Singleline)
+        For Each tag As Match In Regex.Matches(Html, "<textarea\b([^>]*name=[^>]*)>(.*?)</textarea>", RegexOptions.Singleline)
             result(Attributes(tag.Value)("name")) = HttpUtility.HtmlDecode(Regex.Replace(tag.Groups(2).Value, "^\r?\n", ""))
         Next
         For Each pair As String In changes
@@ -73,9 +73,10 @@ Public Class Designer
         Return Html
     End Function
 
-    ' The preview of the selected page, as the repeater renders it.
+    ' The preview of the selected page, as the repeater renders it, without the white space
+    ' before each tag.
     Public Function Preview() As String
-        Return Regex.Match(Html, "<div class=""divPreview"">(.*?)btnCreateTable", RegexOptions.Singleline).Groups(1).Value
+        Return Regex.Replace(Regex.Match(Html, "<div class=""divPreview"">(.*?)btnCreateTable", RegexOptions.Singleline).Groups(1).Value, "\s+<", "<")
     End Function
 
     Public Function Warned(ByVal text As String) As Boolean
@@ -90,8 +91,9 @@ Public Class Designer
         Return Regex.Match(Html, ">" & Regex.Escape(desc) & "<input type='hidden' id='hdnChkItem' value='(\w+)'").Groups(1).Value
     End Function
 
-    Public Function SelectedForm() As String
-        Return Fields({})("ddlChklMaster")
+    ' The value that the browser would post for the field name, Nothing when it posts none.
+    Public Function Value(ByVal name As String) As String
+        Return Fields({}).GetValueOrDefault(name)
     End Function
 
     ' Adds a form through its dialog and chooses it in the forms list; returns its code.

@@ -14,7 +14,7 @@ Public Class SiteTests
         Dim designer As New Designer(Site)
         Assert.Matches("<option selected=""selected"" value=""0001"">Sample</option>", designer.Html)
         Assert.Matches("<input id=""rdolPage_0"" type=""radio"" name=""rdolPage"" value=""1"" checked=""checked""[^>]*/><label for=""rdolPage_0"">Page 1</label>", designer.Html)
-        Assert.Matches("Sample group <input type='hidden' id='hdnChkGroup'.*Sample question<input type='hidden' id='hdnChkItem'.*<input type='text'", designer.Preview())
+        Assert.Matches("Sample group<input type='hidden' id='hdnChkGroup'.*Sample question<input type='hidden' id='hdnChkItem'.*<input type='text'", designer.Preview())
     End Sub
 
     <Fact>
