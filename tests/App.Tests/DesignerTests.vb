@@ -9,9 +9,9 @@ Public Class DesignerTests
     End Sub
 
     ' A new form of its own for each test, chosen in the forms list.
-    Private Function NewDesigner(ByRef formCode As String) As Designer
+    Private Function NewDesigner() As Designer
         Dim designer As New Designer(Site)
-        formCode = designer.NewForm("Form " & Guid.NewGuid().ToString("N").Substring(0, 8))
+        designer.NewForm("Form " & Guid.NewGuid().ToString("N").Substring(0, 8))
         Return designer
     End Function
 
@@ -48,11 +48,10 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub ChoosingAFormShowsItsPagesAndFirstPage()
-        Dim first As String = Nothing, second As String = Nothing
-        Dim designer As Designer = NewDesigner(first)
+        Dim designer As Designer = NewDesigner()
+        Dim first As String = designer.Value("ddlChklMaster")
         designer.AddGroup("First form group")
-        designer.NewForm("Second " & first)
-        second = designer.Value("ddlChklMaster")
+        Dim second As String = designer.NewForm("Second " & first)
         designer.AddGroup("Second form group")
         designer.Post("imgbtnAddPage")
         designer.Post("ddlChklMaster", "ddlChklMaster=" & first)
@@ -66,8 +65,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub AddPageWaitsForAGroupOnTheLastPageThenAddsTheNext()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.Post("imgbtnAddPage")
         Assert.True(designer.Warned("No items in last page.Please add items to last page"))
         Assert.Equal("1*", Pages(designer))
@@ -89,8 +88,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub ChoosingAPageShowsOnlyItsGroups()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Page one group")
         designer.AddQuestion("Page one group", "Page one question", "T")
         designer.Post("imgbtnAddPage")
@@ -105,8 +104,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub AddGroupAddsATopGroupToTheSelectedPageAndEmptyNameWarns()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.Post(Regex.Match(designer.Html, "__doPostBack\(&#39;(repChecklist\$ctl\d+\$lnkBtnAddGroup)&#39;").Groups(1).Value)
         Assert.Contains("id=""divChecklistGroup""", designer.Html)
         designer.Post("btnGroupAdd", "txtChklGroup= ")
@@ -122,8 +121,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub SubGroupLandsUnderItsParentOnThePageItWasAddedTo()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Page one parent")
         designer.Post("imgbtnAddPage")
         designer.AddGroup("Parent")
@@ -135,8 +134,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub EditGroupRenamesItKeepingItsCodeAndQuestions()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Old name")
         designer.AddQuestion("Old name", "Kept question", "T")
         Dim group As String = designer.GroupCode("Old name")
@@ -150,8 +149,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub DeleteGroupTakesItsSubGroupsAndQuestionsOnly()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Doomed")
         designer.AddQuestion("Doomed", "Doomed question", "T")
         designer.AddGroup("Doomed child", "Doomed")
@@ -168,8 +167,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub AddQuestionStoresEachAnswerTypeAndRendersIt()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Answers")
         designer.Post("imgbtnAddItem", "hdnGroupCode=" & designer.GroupCode("Answers"), "hdnItemCode=")
         Assert.Contains("id=""DivChecklistItem""", designer.Html)
@@ -196,8 +195,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub AddQuestionWarnsAndStoresNothingWithoutDescriptionOptionsOrOtherCaption()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Checked")
         designer.AddQuestion("Checked", " ", "T")
         Assert.True(designer.Warned("Please enter description"))
@@ -211,8 +210,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub EditQuestionFillsTheDialogForItsTypeAndUpdatesIt()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Edited")
         designer.AddQuestion("Edited", "Pick one", "R", "txtOrder=7", "txtMultipleData=Up,Down", "chkOtherReq=on", "txtOtherCaption=Sideways")
         designer.AddQuestion("Edited", "Free text", "K", "txtCustomData=<i>Draft</i>")
@@ -227,8 +226,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub DeleteQuestionRemovesOnlyIt()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Held")
         designer.AddQuestion("Held", "Going", "T")
         designer.AddQuestion("Held", "Staying", "T")
@@ -239,8 +238,8 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub PreviewNestsGroupsInTreeOrderAndSplitsQuotedOptions()
-        Dim code As String = Nothing
-        Dim designer As Designer = NewDesigner(code)
+        Dim designer As Designer = NewDesigner()
+        Dim code As String = designer.Value("ddlChklMaster")
         designer.AddGroup("Empty top")
         designer.AddGroup("Second top")
         designer.AddQuestion("Second top", "Top question", "C", "txtMultipleData=""a,b"",c", "chkOtherReq=on", "txtOtherCaption=More")
