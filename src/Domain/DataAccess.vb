@@ -9,7 +9,7 @@ Namespace Cylaza.Mediware.CAS.Domain
     '               and runs commands whose values are parameters (@p0, @p1, ...)
     '-----------------------------------------------------------------
     Friend Module DataAccess
-        Friend Const DefaultConnection As String = "DynForm"
+        Private Const DefaultConnection As String = "DynForm"
 
         Friend Function OpenConnection(ByVal name As String) As DbConnection
             Dim setting As ConnectionStringSettings = ConfigurationManager.ConnectionStrings(If(String.IsNullOrEmpty(name), DefaultConnection, name))
