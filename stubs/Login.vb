@@ -1,7 +1,8 @@
 '=================================================================
 ' Stand-in for the sign-in service, mapped to ~/Login.aspx in web.config. It asks for a user
 ' code, keeps it in Session("UserCode") and returns to the page named by ReturnUrl; an empty
-' code asks again. It checks no password.
+' code asks again. The form posts back to its own address, ReturnUrl included. It checks no
+' password.
 '-----------------------------------------------------------------
 Public Class LoginStub
     Implements System.Web.IHttpHandler
@@ -25,6 +26,6 @@ Public Class LoginStub
         context.Response.Write("<!DOCTYPE HTML><html><head><title>Sign in</title></head><body><form method=""post"">" &
             "<label for=""UserCode"">User code</label> <input type=""text"" id=""UserCode"" name=""UserCode"" autofocus/> " &
             "<input type=""submit"" value=""Sign in""/>" & If(context.Request.HttpMethod = "POST", " Please enter a user code", "") &
-            "<input type=""hidden"" name=""ReturnUrl"" value=""" & System.Web.HttpUtility.HtmlAttributeEncode(returnUrl) & """/></form></body></html>")
+            "</form></body></html>")
     End Sub
 End Class
