@@ -487,7 +487,7 @@ Public Class CheckListForm
                     If iFlag = True Then
                         sTemp += "<ul>"
                     End If
-                    sTemp += "<li style='list-style-type:non;'><div class='divQuestion'>"
+                    sTemp += "<li style='list-style-type:none;'><div class='divQuestion'>"
 
                     If Not IsDBNull(DT.Rows(CntBind).Item("CKD_DESC")) Then
                         sTemp += DT.Rows(CntBind).Item("CKD_DESC") & "<input type='hidden' id='hdnChkItem' value='"
