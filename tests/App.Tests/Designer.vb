@@ -59,11 +59,12 @@ Public Class Designer
     ' and the button, image button or event target named by clicked.
     Public Function Post(ByVal clicked As String, ByVal ParamArray values As String()) As String
         Dim data As Dictionary(Of String, String) = Fields(values)
+        Dim submit As Match = Regex.Match(Html, "<input type=""submit"" name=""" & Regex.Escape(clicked) & """[^>]*>")
         If Regex.IsMatch(Html, "<input type=""image"" name=""" & Regex.Escape(clicked) & """") Then
             data(clicked & ".x") = "5"
             data(clicked & ".y") = "5"
-        ElseIf Regex.IsMatch(Html, "<input type=""submit"" name=""" & Regex.Escape(clicked) & """") Then
-            data(clicked) = Attributes(Regex.Match(Html, "<input type=""submit"" name=""" & Regex.Escape(clicked) & """[^>]*>").Value)("value")
+        ElseIf submit.Success Then
+            data(clicked) = Attributes(submit.Value)("value")
         Else
             data("__EVENTTARGET") = clicked
         End If
