@@ -674,11 +674,11 @@ Public Class CheckListForm
     <WebMethod()> _
     Public Shared Function CreatTable(ByVal paramData As Dictionary(Of String, String)) As Boolean
         Dim objcom = New GenFunction()
-        Dim test As New Cylaza.Mediware.CAS.Domain.DynBLL()
+        Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
         Dim table As New List(Of Cylaza.Mediware.CAS.Core.DynDto)
         Try
             Dim NameArray As String() = paramData("id").Split(",")
-            Dim Namearray1 As String() = paramData("type").Split(",")
+            Dim TypeArray As String() = paramData("type").Split(",")
             If Not IsSafeIdentifier(paramData("name")) Then
                 Return False
             End If
@@ -706,22 +706,22 @@ Public Class CheckListForm
             Dim dtoDynName As New Cylaza.Mediware.CAS.Core.DynDto
             dtoDynName.Tablename = "DYN" + paramData("name")
             table.Add(dtoDynName)
-            For Iterator1 As Integer = 1 To NameArray.Length() - 1
-                Dim dtoDynName1 As New Cylaza.Mediware.CAS.Core.DynDto
-                If Not IsSafeIdentifier(Left(NameArray(Iterator1), 15)) Then
+            For Cnt As Integer = 1 To NameArray.Length() - 1
+                Dim dtoDynField As New Cylaza.Mediware.CAS.Core.DynDto
+                If Not IsSafeIdentifier(Left(NameArray(Cnt), 15)) Then
                     Return False
                 End If
-                If Namearray1(Iterator1) = "checkbox" Then
-                    dtoDynName1.TableField = Left(NameArray(Iterator1), 15) & "  char(1) "
-                ElseIf Namearray1(Iterator1) = "radio" Then
-                    dtoDynName1.TableField = Left(NameArray(Iterator1), 15) & "  char(1) "
+                If TypeArray(Cnt) = "checkbox" Then
+                    dtoDynField.TableField = Left(NameArray(Cnt), 15) & "  char(1) "
+                ElseIf TypeArray(Cnt) = "radio" Then
+                    dtoDynField.TableField = Left(NameArray(Cnt), 15) & "  char(1) "
                 Else
-                    dtoDynName1.TableField = Left(NameArray(Iterator1), 15) & "  varchar2(3000) "
+                    dtoDynField.TableField = Left(NameArray(Cnt), 15) & "  varchar2(3000) "
                 End If
-                dtoDynName1.Tablename = "DYN" + paramData("name")
-                table.Add(dtoDynName1)
+                dtoDynField.Tablename = "DYN" + paramData("name")
+                table.Add(dtoDynField)
             Next
-            test.CreateDynTable(table)
+            objDynDAL.CreateDynTable(table)
             Return True
         Catch ex As Exception
             objcom.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
