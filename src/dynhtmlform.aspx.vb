@@ -90,8 +90,7 @@ Public Class CheckListForm
     '-----------------------------------------------------------------
     Protected Sub imgbtnAddPage_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imgbtnAddPage.Click
         Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
-        Dim DT As New DataTable()
-        DT = objDynDAL.AddPages(ddlChklMaster.SelectedValue, rdolPage.Items.Count)
+        Dim DT As DataTable = objDynDAL.AddPages(ddlChklMaster.SelectedValue, rdolPage.Items.Count)
         If DT.Rows.Count = 0 And rdolPage.Items.Count <> 0 Then
             RunScript("ShowError('Warning','No items in last page.Please add items to last page');")
             Exit Sub
@@ -307,8 +306,7 @@ Public Class CheckListForm
     '-----------------------------------------------------------------
     Protected Sub imgbtnEditGroup_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imgbtnEditGroup.Click
         Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
-        Dim sDesc As String = ""
-        sDesc = objDynDAL.LoadFormGroup(CStr(hdnGroupCode.Value), CStr(ddlChklMaster.SelectedValue))
+        Dim sDesc As String = objDynDAL.LoadFormGroup(hdnGroupCode.Value, ddlChklMaster.SelectedValue)
         divChecklistGroup.Visible = True
         txtChklGroup.Value = sDesc
     End Sub
@@ -335,8 +333,7 @@ Public Class CheckListForm
     '-----------------------------------------------------------------
     Protected Sub imgbtnEditItem_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imgbtnEditItem.Click
         Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
-        Dim DT As New DataTable()
-        DT = objDynDAL.LoadItem(ddlChklMaster.SelectedValue, hdnItemCode.Value.Trim())
+        Dim DT As DataTable = objDynDAL.LoadItem(ddlChklMaster.SelectedValue, hdnItemCode.Value.Trim())
         If DT.Rows.Count > 0 Then
             txtItemDesc.Text = DT.Rows(0).Item("CKD_DESC").ToString()
             txtOrder.Value = DT.Rows(0).Item("CKD_ORDER").ToString()
@@ -408,11 +405,9 @@ Public Class CheckListForm
     '-----------------------------------------------------------------
     Private Sub FillChklMaster()
         Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
-        Dim DT As New DataTable()
-        DT = objDynDAL.LoadDynMaster
-        ddlChklMaster.DataSource = DT
-        ddlChklMaster.DataValueField = ("CK_CODE")
-        ddlChklMaster.DataTextField = ("CKL_NAME")
+        ddlChklMaster.DataSource = objDynDAL.LoadDynMaster()
+        ddlChklMaster.DataValueField = "CK_CODE"
+        ddlChklMaster.DataTextField = "CKL_NAME"
         ddlChklMaster.DataBind()
     End Sub
 
@@ -423,7 +418,7 @@ Public Class CheckListForm
     '-----------------------------------------------------------------
     Private Sub FillRepeater()
         Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
-        Dim DT As New DataTable()
+        Dim DT As DataTable
         Dim sGroupCode As String = ""
         Dim iGroupCount As Integer = -1
         Dim iCount As Integer = 0
@@ -608,11 +603,9 @@ Public Class CheckListForm
     '-----------------------------------------------------------------
     Private Sub FillPages()
         Dim objDynDAL As New Cylaza.Mediware.CAS.Domain.DynBLL()
-        Dim DT As New DataTable()
-        DT = objDynDAL.LoadPages(ddlChklMaster.SelectedValue)
-        rdolPage.DataSource = DT
-        rdolPage.DataValueField = ("NPAGENO")
-        rdolPage.DataTextField = ("CPAGENAME")
+        rdolPage.DataSource = objDynDAL.LoadPages(ddlChklMaster.SelectedValue)
+        rdolPage.DataValueField = "NPAGENO"
+        rdolPage.DataTextField = "CPAGENAME"
         rdolPage.DataBind()
         If rdolPage.Items.Count = 0 Then
             rdolPage.Items.Add(New ListItem("Page 1", "1"))
