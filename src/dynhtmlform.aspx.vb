@@ -421,13 +421,13 @@ Public Class CheckListForm
         Dim DT As DataTable
         Dim sGroupCode As String = ""
         Dim iGroupCount As Integer = -1
-        Dim iCount As Integer = 0
-        Dim iFlag As Boolean
+        Dim iQuoteCount As Integer = 0
+        Dim isNewGroup As Boolean
         Dim sTemp As String
         Dim sItemvalue As String = ""
-        Dim sItemCode As String = ""
-        Dim DT1 As New DataTable()
-        DT1.Columns.Add("sHtml")
+        Dim sTopGroupCode As String = ""
+        Dim DTHtml As New DataTable()
+        DTHtml.Columns.Add("sHtml")
         If rdolPage.Items.Count = 0 Then
             repChecklist.DataBind()
             RunScript("$('#divPage').hide();")
@@ -439,7 +439,7 @@ Public Class CheckListForm
             End If
             For CntBind As Integer = 0 To DT.Rows.Count - 1
 
-                iFlag = False
+                isNewGroup = False
                 If CntBind = 0 Then
                     sTemp = "<ul>"
                 Else
@@ -451,9 +451,9 @@ Public Class CheckListForm
                     If sGroupCode <> DT.Rows(CntBind).Item("CKG_CODE") Then
                         If DT.Rows(CntBind).Item("LEVEL") = 1 Then
                             iGroupCount = (-1)
-                            sItemCode = DT.Rows(CntBind).Item("CKG_CODE")
+                            sTopGroupCode = DT.Rows(CntBind).Item("CKG_CODE")
                             sTemp += "<li> <span style='font-weight:bold;' id='spnHeader' >"
-                            sTemp += DT.Rows(CntBind).Item("CKG_NAME") & " <input type='hidden' id='hdnChkGroup' value='" & sItemCode & "'/> "
+                            sTemp += DT.Rows(CntBind).Item("CKG_NAME") & " <input type='hidden' id='hdnChkGroup' value='" & sTopGroupCode & "'/> "
                             If Not IsDBNull(DT.Rows(CntBind).Item("CD_CODE")) Then
                                 sTemp += "<input type='hidden' id='hdnSubGroup' value='0'/>"
                             Else
@@ -473,13 +473,13 @@ Public Class CheckListForm
                             sTemp += DT.Rows(CntBind).Item("CKG_NAME") & " <input type='hidden' id='hdnChkGroup' value='" & DT.Rows(CntBind).Item("CKG_CODE") & "'/> </span>"
 
                         End If
-                        iFlag = True
+                        isNewGroup = True
                     End If
                     sGroupCode = DT.Rows(CntBind).Item("CKG_CODE")
                 End If
 
                 If Not IsDBNull(DT.Rows(CntBind).Item("CD_CODE")) Then
-                    If iFlag = True Then
+                    If isNewGroup = True Then
                         sTemp += "<ul>"
                     End If
                     sTemp += "<li style='list-style-type:none;'><div class='divQuestion'>"
@@ -490,15 +490,15 @@ Public Class CheckListForm
 
                     sTemp += DT.Rows(CntBind).Item("CD_CODE") & "' /> </div><div class='divAnswer'>"
 
-                    Dim strCount As String() = DT.Rows(CntBind).Item("CKD_COMBO_ENTRY").ToString().Split(",")
-                    For count As Integer = 0 To strCount.Length - 1
-                        sItemvalue += strCount(count)
-                        iCount = sItemvalue.Split(Chr(34)).Length - 1
-                        If iCount Mod 2 > 0 Then
-                            strCount(count) = ""
+                    Dim strOptions As String() = DT.Rows(CntBind).Item("CKD_COMBO_ENTRY").ToString().Split(",")
+                    For count As Integer = 0 To strOptions.Length - 1
+                        sItemvalue += strOptions(count)
+                        iQuoteCount = sItemvalue.Split(ControlChars.Quote).Length - 1
+                        If iQuoteCount Mod 2 > 0 Then
+                            strOptions(count) = ""
                             sItemvalue += ","
                         Else
-                            strCount(count) = sItemvalue.Trim.Replace(Chr(34) & "," & Chr(34), ",")
+                            strOptions(count) = sItemvalue.Trim.Replace(ControlChars.Quote & "," & ControlChars.Quote, ",")
                             sItemvalue = ""
                         End If
                     Next
@@ -512,11 +512,11 @@ Public Class CheckListForm
                             Case "K"
                                 sTemp += "<div class='divCkEditor' contenteditable='true' > " & DT.Rows(CntBind).Item("CKD_COMBO_ENTRY").ToString() & "</div>"
                             Case "R"
-                                For Cnt As Integer = 0 To strCount.Length - 1
-                                    If strCount(Cnt) <> "" Then
+                                For Cnt As Integer = 0 To strOptions.Length - 1
+                                    If strOptions(Cnt) <> "" Then
                                         sTemp += "<div><input type='radio' id='rdo" & DT.Rows(CntBind).Item("CD_CODE")
                                         sTemp += Cnt & "' name='rdo" & DT.Rows(CntBind).Item("CD_CODE") & "' value='"
-                                        sTemp += strCount(Cnt) & "'/><label for='rdo" & DT.Rows(CntBind).Item("CD_CODE") & Cnt & "'>" & strCount(Cnt) + "</label></div>"
+                                        sTemp += strOptions(Cnt) & "'/><label for='rdo" & DT.Rows(CntBind).Item("CD_CODE") & Cnt & "'>" & strOptions(Cnt) + "</label></div>"
                                     End If
                                 Next
                                 If DT.Rows(CntBind).Item("CKD_OTHER") = "Y" Then
@@ -525,10 +525,10 @@ Public Class CheckListForm
                                     sTemp += "<input type='text' id='txt" & DT.Rows(CntBind).Item("CD_CODE") & "Other' /> </div>"
                                 End If
                             Case "C"
-                                For Cnt As Integer = 0 To strCount.Length - 1
-                                    If strCount(Cnt) <> "" Then
+                                For Cnt As Integer = 0 To strOptions.Length - 1
+                                    If strOptions(Cnt) <> "" Then
                                         sTemp += "<div><input type='checkbox' id='chk" & DT.Rows(CntBind).Item("CD_CODE") & Cnt & "' name='chk" & DT.Rows(CntBind).Item("CD_CODE") & "' value='"
-                                        sTemp += strCount(Cnt) & "'/><label for='chk" & DT.Rows(CntBind).Item("CD_CODE") & Cnt & "'>" & strCount(Cnt) & "</label></div>"
+                                        sTemp += strOptions(Cnt) & "'/><label for='chk" & DT.Rows(CntBind).Item("CD_CODE") & Cnt & "'>" & strOptions(Cnt) & "</label></div>"
                                     End If
                                 Next
                                 If DT.Rows(CntBind).Item("CKD_OTHER") = "Y" Then
@@ -568,7 +568,7 @@ Public Class CheckListForm
                 If CntBind <> DT.Rows.Count - 1 Then
                     If DT.Rows(CntBind).Item("CKG_CODE") <> DT.Rows(CntBind + 1).Item("CKG_CODE") Then
 
-                        If sItemCode <> DT.Rows(CntBind + 1).Item("CPARENT_GROUP").ToString() Then
+                        If sTopGroupCode <> DT.Rows(CntBind + 1).Item("CPARENT_GROUP").ToString() Then
                             sTemp += "</li>"
                         End If
 
@@ -581,16 +581,16 @@ Public Class CheckListForm
                     sTemp += "</ul>"
                 End If
 
-                Dim DR = DT1.NewRow()
+                Dim DR = DTHtml.NewRow()
                 DR("sHtml") = sTemp
                 If Len(Request("Debug")) > 0 AndAlso Request("Debug") = "True" Then
                     Dim Logger As New GenFunction
                     Logger.AddToLogFile("DynForm : " & sTemp, Nothing, "", "")
                 End If
-                DT1.Rows.Add(DR)
+                DTHtml.Rows.Add(DR)
             Next
-            DT1.AcceptChanges()
-            repChecklist.DataSource = DT1
+            DTHtml.AcceptChanges()
+            repChecklist.DataSource = DTHtml
             repChecklist.DataBind()
             RunScript("$('.xdsoft_datetimepicker').hide();")
         End If
