@@ -1021,7 +1021,8 @@ Public Class dynhtmlform_aspx
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Sub __BuildControlTree(ByVal __ctrl As dynhtmlform_aspx)
         ' Runs before any control is created, so culture settings made there apply while the tree
-        ' is built and later bound. The Eval conversion below uses CurrentCulture.
+        ' is built and later bound. The Eval conversion in __DataBind__control20 uses
+        ' CurrentCulture.
         Me.InitializeCulture()
         Dim head As System.Web.UI.HtmlControls.HtmlHead
         Dim form As System.Web.UI.HtmlControls.HtmlForm

@@ -1,4 +1,4 @@
--- Schema of the dynamic form designer, applied by DynBLL when the database has no tables.
+-- Schema of the dynamic form designer, applied by DataAccess when the database has no tables.
 CREATE TABLE DD_DYN_FORM_MST (
     CK_CODE char(4) PRIMARY KEY,
     CKL_NAME varchar2(250) NOT NULL,

@@ -1,5 +1,5 @@
 ' Each action of the designer, posted back as the browser posts it, and the rules of the data
-' layer below them (issue: every designer action works from the browser).
+' layer below them.
 <Collection("Site")>
 Public Class DesignerTests
     Private ReadOnly Site As Site

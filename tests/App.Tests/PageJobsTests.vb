@@ -1,7 +1,7 @@
 Imports System.Text
 
 ' The jobs of the page besides the designer's buttons: the form's data table, the debug log and
-' the preview from another database (issue: Create Table, the debug log and Conn).
+' the preview from another database.
 <Collection("Site")>
 Public Class PageJobsTests
     Private ReadOnly Site As Site

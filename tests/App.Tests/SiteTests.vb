@@ -1,6 +1,6 @@
 Imports System.Net
 
-' The site starts, asks for sign-in, and opens the designer (issue: build, start and open).
+' The site starts, asks for sign-in, and opens the designer.
 <Collection("Site")>
 Public Class SiteTests
     Private ReadOnly Site As Site
